@@ -48,4 +48,42 @@ Public Class RegisterTests
                      End Sub)
     End Sub
 
+    <Fact>
+    Public Sub GetLicenseOpensTheLicencePageInTheBrowser()
+        Dim log As String = Path.GetTempFileName()
+        Environment.SetEnvironmentVariable("IEXPLORE_LOG", log)
+        SaveCustomer("", "", "")
+        OpenRegister(Sub(dialog)
+                         dialog.txtFullname.Text = "Ann Lee"
+                         dialog.txtEmail.Text = "ann@example.com"
+                         dialog.bnGetLicense.PerformClick()
+                     End Sub)
+        Dim deadline As Date = Date.Now.AddSeconds(10)
+        While File.ReadAllText(log) = "" AndAlso Date.Now < deadline
+            Threading.Thread.Sleep(50)
+        End While
+        Assert.Equal("http://www.elravex.example/l/?e=ann@example.com&v=" & Settings.Version & "&vp=" & Settings.VersionPremium &
+                     "&n=Ann+Lee&cid=" & New License().GetUniqueId() & "&p=MYBD" & vbLf, File.ReadAllText(log))
+    End Sub
+
+    <Theory>
+    <InlineData("")>
+    <InlineData("not a licence")>
+    Public Sub RegisterRefusesEmptyOrWrongLicence(licence As String)
+        SaveCustomer("Ann Lee", "ann@example.com", "")
+        OpenRegister(Sub(dialog)
+                         dialog.txtFullname.Text = "Bob Roe"
+                         dialog.txtEmail.Text = "bob@example.com"
+                         dialog.TxtLicense.Text = licence
+                         Dim closed As Boolean = False
+                         AddHandler dialog.FormClosing, Sub() closed = True
+                         dialog.btnRegister.PerformClick()
+                         Assert.False(closed)
+                     End Sub)
+        Assert.Equal("Ann Lee", Settings.LicenseCustomerFullname)
+        Assert.Equal("ann@example.com", Settings.LicenseCustomerEmail)
+        Assert.Equal("", Settings.LicenseCustomerLicense)
+        Assert.True(Forms.MainMyBD.lblRegister.Enabled)
+    End Sub
+
 End Class
