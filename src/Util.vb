@@ -193,10 +193,14 @@ Public Class Util
                     Return ByteArraySearch
                 End If
             Else
+                ' A run that fails part-way is tried again from the byte after its start.
+                If match > 0 Then ix = ByteArraySearch
                 ByteArraySearch = -1
                 match = 0
             End If
         Next
+        ' A run still partial at the end of SearchIn is no match.
+        Return -1
     End Function
 
     Public Shared Function GetDuration(ByVal movieFullPath As String) As String
@@ -230,6 +234,7 @@ Public Class Util
         Dim isoFile As New CDReader(sourceStream, True)
 
         Dim Files = isoFile.GetFiles(PathTOGetListOfFile)
+        sourceStream.Close()
 
         Return Files
     End Function
