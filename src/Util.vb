@@ -228,15 +228,15 @@ Public Class Util
 
 
     Public Shared Function GetIsoBDFiles(ByVal ISO As String, ByVal PathTOGetListOfFile As String) As String()
-        Dim sourceStream As New FileStream(ISO, FileMode.Open)
+        Using sourceStream As New FileStream(ISO, FileMode.Open)
 
-        ' The True argument makes CDReader read Joliet names where present.
-        Dim isoFile As New CDReader(sourceStream, True)
+            ' The True argument makes CDReader read Joliet names where present.
+            Dim isoFile As New CDReader(sourceStream, True)
 
-        Dim Files = isoFile.GetFiles(PathTOGetListOfFile)
-        sourceStream.Close()
+            Dim Files = isoFile.GetFiles(PathTOGetListOfFile)
 
-        Return Files
+            Return Files
+        End Using
     End Function
 
     Public Shared Function SecondsToTime(ByVal _Seconds As Double) As String

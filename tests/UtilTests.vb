@@ -66,6 +66,7 @@ Public Class UtilTests
         builder.AddFile("BDMV\PLAYLIST\00000.mpls", New Byte() {2})
         builder.Build(iso)
         Assert.Equal({"\BDMV\STREAM\00000.m2ts;1"}, Util.GetIsoBDFiles(iso, "\BDMV\STREAM"))
+        Assert.Throws(Of DirectoryNotFoundException)(Function() Util.GetIsoBDFiles(iso, "\BDMV\BACKUP"))
         Assert.Equal({"\BDMV\PLAYLIST\00000.mpls;1"}, Util.GetIsoBDFiles(iso, "\BDMV\PLAYLIST"))
     End Sub
 
