@@ -35,14 +35,10 @@ Public Class Util
             strValue = strValue.Remove(Counters - 6, 6 + strToFilterOut.Length)
         End While
 
-        Dim TitleCount As Integer = 0
         Dim TitleCol As New List(Of System.Web.UI.WebControls.ListItem)
         Dim NewTitlePos As Integer = 0
-        Dim pos1 As Integer = strValue.Length
 
         While (True)
-            Dim strNumber = 0
-            Dim strNumberLenght = strValue.Length
             Dim pos2 = strValue.IndexOf(" File ", NewTitlePos)
             If pos2 = -1 Then Exit While
 
@@ -53,7 +49,6 @@ Public Class Util
 
             Dim NumeroPista As String =
             CInt(strValue.Substring(strValue.IndexOf("was added as title #", pos2) + "was added as title #".Length, 3)).ToString
-            TitleCount += 1
             NewTitlePos = pos2 + " File ".Length
 
             TitleCol.Add(New ListItem(Nombre, NumeroPista))
@@ -72,14 +67,10 @@ Public Class Util
             strValue = strValue.Remove(Counters - 6, 6 + strToFilterOut.Length)
         End While
 
-        Dim TitleCount As Integer = 0
         Dim TitleCol As New List(Of System.Web.UI.WebControls.ListItem)
         Dim NewTitlePos As Integer = 0
-        Dim pos1 As Integer = strValue.Length
 
         While (True)
-            Dim strNumber = 0
-            Dim strNumberLenght = strValue.Length
             ' Each entry starts at " File ". The name runs up to the next ".m" after that point.
             Dim pos2 = strValue.IndexOf(" File ", NewTitlePos)
             If pos2 = -1 Then Exit While
@@ -96,7 +87,6 @@ Public Class Util
             ' Substring throw.
             Dim NumeroPista As String =
             CInt(strValue.Substring(strValue.IndexOf("was added as title #", pos2) + "was added as title #".Length, 3)).ToString
-            TitleCount += 1
             ' Moves past the current " File " so the next search finds the following entry.
             NewTitlePos = pos2 + " File ".Length
 
