@@ -26,45 +26,45 @@ Public Class Util
         Return Size
     End Function
 
-    Public Shared Function ProcessLogInfoOld(ByVal Str1 As String) As List(Of System.Web.UI.WebControls.ListItem)
-        Dim strValue As String = Str1
+    Public Shared Function ProcessLogInfoOld(ByVal LogInfo As String) As List(Of System.Web.UI.WebControls.ListItem)
+        Dim strValue As String = LogInfo
         Dim strToFilterOut As String = ":0000"
 
         While strValue.Contains(strToFilterOut)
-            Dim Counters As Integer = strValue.IndexOf(strToFilterOut)
-            strValue = strValue.Remove(Counters - 6, 6 + strToFilterOut.Length)
+            Dim FilterPos As Integer = strValue.IndexOf(strToFilterOut)
+            strValue = strValue.Remove(FilterPos - 6, 6 + strToFilterOut.Length)
         End While
 
         Dim TitleCol As New List(Of System.Web.UI.WebControls.ListItem)
         Dim NewTitlePos As Integer = 0
 
         While (True)
-            Dim pos2 = strValue.IndexOf(" File ", NewTitlePos)
-            If pos2 = -1 Then Exit While
+            Dim FilePos = strValue.IndexOf(" File ", NewTitlePos)
+            If FilePos = -1 Then Exit While
 
-            Dim strMKVPos = strValue.IndexOf(".m", pos2)
+            Dim strMKVPos = strValue.IndexOf(".m", FilePos)
             If strMKVPos = -1 Then Exit While
             Dim Nombre As String =
-            strValue.Substring(pos2 + " File ".Length, strMKVPos - pos2 - " File ".Length)
+            strValue.Substring(FilePos + " File ".Length, strMKVPos - FilePos - " File ".Length)
 
             Dim NumeroPista As String =
-            CInt(strValue.Substring(strValue.IndexOf("was added as title #", pos2) + "was added as title #".Length, 3)).ToString
-            NewTitlePos = pos2 + " File ".Length
+            CInt(strValue.Substring(strValue.IndexOf("was added as title #", FilePos) + "was added as title #".Length, 3)).ToString
+            NewTitlePos = FilePos + " File ".Length
 
             TitleCol.Add(New ListItem(Nombre, NumeroPista))
         End While
 
         Return TitleCol
     End Function
-    Public Shared Function ProcessLogInfo(ByVal Str1 As String) As List(Of System.Web.UI.WebControls.ListItem)
-        Dim strValue As String = Str1
+    Public Shared Function ProcessLogInfo(ByVal LogInfo As String) As List(Of System.Web.UI.WebControls.ListItem)
+        Dim strValue As String = LogInfo
         Dim strToFilterOut As String = ":0000"
 
         ' Each ":0000" is removed together with the 6 characters before it. Every occurrence
         ' therefore needs at least 6 characters ahead of it, or Remove throws.
         While strValue.Contains(strToFilterOut)
-            Dim Counters As Integer = strValue.IndexOf(strToFilterOut)
-            strValue = strValue.Remove(Counters - 6, 6 + strToFilterOut.Length)
+            Dim FilterPos As Integer = strValue.IndexOf(strToFilterOut)
+            strValue = strValue.Remove(FilterPos - 6, 6 + strToFilterOut.Length)
         End While
 
         Dim TitleCol As New List(Of System.Web.UI.WebControls.ListItem)
@@ -72,23 +72,23 @@ Public Class Util
 
         While (True)
             ' Each entry starts at " File ". The name runs up to the next ".m" after that point.
-            Dim pos2 = strValue.IndexOf(" File ", NewTitlePos)
-            If pos2 = -1 Then Exit While
+            Dim FilePos = strValue.IndexOf(" File ", NewTitlePos)
+            If FilePos = -1 Then Exit While
 
-            Dim strMKVPos = strValue.IndexOf(".m", pos2)
+            Dim strMKVPos = strValue.IndexOf(".m", FilePos)
             If strMKVPos = -1 Then Exit While
             ' This keeps 5 characters from the ".m" onward. ProcessLogInfoOld cuts the name just
             ' before ".m".
             Dim Nombre As String =
-            strValue.Substring(pos2 + " File ".Length, strMKVPos - pos2 - " File ".Length + 5)
+            strValue.Substring(FilePos + " File ".Length, strMKVPos - FilePos - " File ".Length + 5)
 
             ' Reads exactly 3 characters after the next "was added as title #" phrase and converts
             ' them to an integer, so "007" becomes "7". Fewer than 3 characters left makes
             ' Substring throw.
             Dim NumeroPista As String =
-            CInt(strValue.Substring(strValue.IndexOf("was added as title #", pos2) + "was added as title #".Length, 3)).ToString
+            CInt(strValue.Substring(strValue.IndexOf("was added as title #", FilePos) + "was added as title #".Length, 3)).ToString
             ' Moves past the current " File " so the next search finds the following entry.
-            NewTitlePos = pos2 + " File ".Length
+            NewTitlePos = FilePos + " File ".Length
 
             TitleCol.Add(New ListItem(Nombre, NumeroPista))
         End While
