@@ -8,7 +8,6 @@ Imports DiscUtils.Iso9660
 Public Class Util
     Public Shared Function FormatFileSize(ByVal FileSizeBytes As Long) As String
         Dim Val As Decimal = FileSizeBytes
-        Dim Size As String
         Dim Increments As Integer = 0
         Dim Sizes() As String = New String() {"B", "KB", "MB", "GB"}
 
@@ -21,9 +20,7 @@ Public Class Util
             If Increments >= Sizes.Length - 1 Then Exit While
         End While
 
-        Size = Val.ToString & " " & Sizes(Increments)
-
-        Return Size
+        Return Val.ToString & " " & Sizes(Increments)
     End Function
 
     Public Shared Function ProcessLogInfoOld(ByVal LogInfo As String) As List(Of System.Web.UI.WebControls.ListItem)
@@ -196,8 +193,7 @@ Public Class Util
     Public Shared Function GetDuration(ByVal movieFullPath As String) As String
         If File.Exists(movieFullPath) Then
             Dim shell = CreateObject("Shell.Application")
-            Dim folder = shell.Namespace(Path. _
-                                         GetDirectoryName(movieFullPath))
+            Dim folder = shell.Namespace(Path.GetDirectoryName(movieFullPath))
 
             For Each item In folder.Items
                 If item.Name = Path.GetFileName(movieFullPath) Then
@@ -223,17 +219,14 @@ Public Class Util
             ' The True argument makes CDReader read Joliet names where present.
             Dim isoFile As New CDReader(sourceStream, True)
 
-            Dim Files = isoFile.GetFiles(PathTOGetListOfFile)
-
-            Return Files
+            Return isoFile.GetFiles(PathTOGetListOfFile)
         End Using
     End Function
 
     Public Shared Function SecondsToTime(ByVal _Seconds As Double) As String
         Dim T As TimeSpan = TimeSpan.FromSeconds(_Seconds)
         ' Built from the Hours, Minutes and Seconds components, so 3725 seconds gives "01:02:05".
-        Dim Result As String = T.Hours.ToString().PadLeft(2, "0") + ":" + T.Minutes.ToString().PadLeft(2, "0") + ":" + T.Seconds.ToString().PadLeft(2, "0")
-        Return Result
+        Return T.Hours.ToString().PadLeft(2, "0") + ":" + T.Minutes.ToString().PadLeft(2, "0") + ":" + T.Seconds.ToString().PadLeft(2, "0")
     End Function
 
     Public Shared Function TimeToSeconds(ByVal strTime As String) As Integer
@@ -243,7 +236,6 @@ Public Class Util
         Dim Minutes As Integer = 0
         Dim Seconds As Integer = 0
         sa = strTime.Split(":")
-        Dim ntime As Integer
 
         ' Fields are read from the right. "1:02:05" gives 3725, "2:30" gives 150 and "45" gives
         ' 45. A part that is not a number throws when converted.
@@ -251,9 +243,7 @@ Public Class Util
         If (sa.Count >= 2) Then Minutes = sa(sa.Count - 2)
         If (sa.Count >= 3) Then Hours = sa(sa.Count - 3)
 
-        ntime = Seconds + Minutes * 60 + Hours * 60 * 60
-
-        Return ntime
+        Return Seconds + Minutes * 60 + Hours * 60 * 60
     End Function
 
 
